@@ -389,7 +389,7 @@ Partial Public Class Form1
         txtFlash.Visible = val
     End Sub
 
-    Private Sub dgv_CellMouseEnter(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub dgv_CellMouseEnter(sender As Object, e As DataGridViewCellEventArgs) Handles dgv.CellMouseEnter
         If (System.Text.RegularExpressions.Regex.IsMatch(txtDistributor.Text, "^データ作成ツール$")) Then
             If e.ColumnIndex >= 0 And e.RowIndex >= 0 Then
                 Dim grid As DataGridView = sender
@@ -1884,7 +1884,7 @@ ERROR_EXIT:
     ''' While chkAllch is checked, the value entered in a cell is copied to the same column of all
     ''' 50 rows.
     ''' </summary>
-    Private Sub dgv_CellParsing(sender As Object, e As DataGridViewCellParsingEventArgs)
+    Private Sub dgv_CellParsing(sender As Object, e As DataGridViewCellParsingEventArgs) Handles dgv.CellParsing
         Dim strValue As String
         Dim i1 As Integer
         Dim i2 As Integer
@@ -1910,7 +1910,7 @@ ERROR_EXIT:
     ''' The editing control is reused from cell to cell, so the handler is removed before being
     ''' added again to keep it attached only once.
     ''' </summary>
-    Private Sub DataGridView1_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs)
+    Private Sub DataGridView1_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles dgv.EditingControlShowing
         Dim cb As DataGridViewComboBoxEditingControl = TryCast(e.Control, DataGridViewComboBoxEditingControl)
 
         If cb Is Nothing Then Return
