@@ -1,7 +1,15 @@
 ''' <summary>
-''' The preset grid's control, which the designer makes as dgv. Form1 uses only what
-''' DataGridView itself has.
+''' The preset grid's control, which the designer makes as dgv. Mono's DataGridView never raises
+''' CellParsing, which dgv_CellParsing waits for, so under Mono it is raised here when an edited
+''' value is committed, the point at which Mono raises CellValidating.
 ''' </summary>
 Public Class DataGridViewPlus
     Inherits DataGridView
+
+    Protected Overrides Sub OnCellValidating(ByVal e As DataGridViewCellValidatingEventArgs)
+        MyBase.OnCellValidating(e)
+        If (Type.GetType("Mono.Runtime") IsNot Nothing AndAlso e.Cancel = False AndAlso IsCurrentCellInEditMode) Then
+            OnCellParsing(New DataGridViewCellParsingEventArgs(e.RowIndex, e.ColumnIndex, e.FormattedValue, Columns(e.ColumnIndex).ValueType, CurrentCell.InheritedStyle))
+        End If
+    End Sub
 End Class

@@ -7,6 +7,7 @@
 '   CSM=, SER=, VER=    the stored texts
 '   WHO=                the 8-character model id (DJ-DPX2E when the file has none)
 '   RESTARTS=           how many times AL~RESTART was received
+'   CONNECTED=          the address of the paired device last connected
 '   PAIR=               a paired device, its address in the first 12 characters; one line each
 '   MEMaaaa=            the 16 bytes of memory from address aaaa, as hex
 '   PRGaaaaa=           the 256 bytes of the program area from address aaaaa, as hex
@@ -60,7 +61,10 @@ Module Radio
             If cmd.StartsWith("AL~P") Then Return Access(prog, cmd.Substring(4), 5, {"R"}, {256})
             If cmd = "AL~BTPI?" Then Return If(mem(&H7E) = 0, "NG", CStr(pairs.Count))
             If cmd.StartsWith("AL~BTPI") Then Return pairs(CInt(cmd.Substring(7)))
-            If cmd.StartsWith("AL~BTSID") Then Return If(FindPair(cmd.Substring(8)) < 0, "NG", "OK")
+            If cmd.StartsWith("AL~BTSID") AndAlso FindPair(cmd.Substring(8)) >= 0 Then
+                texts("CONNECTED") = cmd.Substring(8)
+                Return SaveState()
+            End If
             If cmd.StartsWith("AL~BTPC") AndAlso FindPair(cmd.Substring(7)) >= 0 Then
                 pairs.RemoveAt(FindPair(cmd.Substring(7)))
                 Return SaveState()

@@ -97,6 +97,7 @@ End Module
 Friend Module SetMode
     Public Const TX_POWER As Integer = 0
     Public Const CUSTOMER_MODE As Integer = 11
+    Public Const BT_ENABLE As Integer = 13
     Public Const CUSTOMER_VOICE_LV As Integer = 14
     Public Const UC As Integer = 19
     Public Const SCR_CODE As Integer = 20

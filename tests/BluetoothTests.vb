@@ -1,0 +1,46 @@
+''' <summary>
+''' J12: the Bluetooth tab's buttons against the radio stand-in.
+''' </summary>
+Public Class BluetoothTests
+    Private Shared Function Connect(ByVal radio As RadioLink) As Form1
+        Dim form As New Form1
+        form.Show()
+        form.cmbCom.SelectedItem = radio.Port
+        form.TabControl1.SelectedTab = form.TabBluetooth
+        Return form
+    End Function
+
+    <Fact>
+    Public Sub ListsConnectsDeletesAndClears()
+        Using radio As New RadioLink({"PAIR=001122334455 Headset", "PAIR=66778899AABB Speaker"}), form As Form1 = Connect(radio)
+            Assert.Empty(Dialogs.Answer(AddressOf form.btReadPairing.PerformClick))
+            Assert.Equal({"001122334455 Headset", "66778899AABB Speaker"}, form.listPairing.Items.Cast(Of String))
+
+            form.listPairing.SelectedIndex = 1
+            form.btConnectPairing.PerformClick()
+            Assert.Equal("66778899AABB", radio.State("CONNECTED"))
+
+            form.listPairing.SelectedIndex = 0
+            Assert.Equal({"ペアリング情報を解除しました"}, Dialogs.Answer(AddressOf form.btDeletePairing.PerformClick))
+            Assert.Equal("66778899AABB Speaker", radio.State("PAIR"))
+
+            form.btnListClear.PerformClick()
+            Assert.Equal(0, form.listPairing.Items.Count)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ReadReportsBluetoothOffAndNonePaired()
+        Using radio As New RadioLink({}), form As Form1 = Connect(radio)
+            form.listPairing.Items.Add("001122334455 Headset")
+            Assert.Equal({"ペアリングされた機器はありません"}, Dialogs.Answer(AddressOf form.btReadPairing.PerformClick))
+            Assert.Equal(0, form.listPairing.Items.Count)
+
+            form.TabControl1.SelectedTab = form.TabSettings
+            Combo(form, BT_ENABLE).SelectedIndex = 0
+            Assert.Empty(Dialogs.Answer(AddressOf form.btWrite.PerformClick))
+            form.TabControl1.SelectedTab = form.TabBluetooth
+            Assert.Equal({"Bluetoothの設定をONにしてからボタンを押してください"}, Dialogs.Answer(AddressOf form.btReadPairing.PerformClick))
+        End Using
+    End Sub
+End Class
