@@ -96,6 +96,7 @@ End Module
 ''' </summary>
 Friend Module SetMode
     Public Const TX_POWER As Integer = 0
+    Public Const VOL_EXT As Integer = 1
     Public Const CUSTOMER_MODE As Integer = 11
     Public Const BT_ENABLE As Integer = 13
     Public Const CUSTOMER_VOICE_LV As Integer = 14

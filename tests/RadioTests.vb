@@ -4,7 +4,8 @@
 Public Class RadioTests
     ''' <summary>
     ''' Memory as the program lays it out: TX_POWER 1W at byte 14, TX_POWER's box hidden (A5 at
-    ''' 0100 + 24), UC 300 at 0184, DIS_RESET 01 at 0205, preset 1 on CH05 at 1310.
+    ''' 0100 + 24), UC 300 at 0184, DIS_RESET 01 at 0205, preset 1 on CH05 at 1310; FF elsewhere,
+    ''' which shows as the defaults.
     ''' </summary>
     Shared ReadOnly radioMemory As String() = {
         "MEM0000=FFFFFFFFFFFFFFFFFFFFFFFFFFFF01FF",
@@ -25,6 +26,7 @@ Public Class RadioTests
         Using radio As New RadioLink(radioMemory), form As Form1 = Connect(radio)
             Assert.Empty(Dialogs.Answer(AddressOf form.btRead.PerformClick))
             Assert.Equal("1W", Combo(form, TX_POWER).Text)
+            Assert.Equal("中", Combo(form, VOL_EXT).Text)
             Assert.False(Check(form, TX_POWER).Checked)
             Assert.True(Check(form, UC).Checked)
             Assert.Equal("300", Combo(form, UC).Text)
