@@ -2,17 +2,10 @@
 ''' J12: the Bluetooth tab's buttons against the radio stand-in.
 ''' </summary>
 Public Class BluetoothTests
-    Private Shared Function Connect(ByVal radio As RadioLink) As Form1
-        Dim form As New Form1
-        form.Show()
-        form.cmbCom.SelectedItem = radio.Port
-        form.TabControl1.SelectedTab = form.TabBluetooth
-        Return form
-    End Function
-
     <Fact>
     Public Sub ListsConnectsDeletesAndClears()
-        Using radio As New RadioLink({"PAIR=001122334455 Headset", "PAIR=66778899AABB Speaker"}), form As Form1 = Connect(radio)
+        Using radio As New RadioLink({"PAIR=001122334455 Headset", "PAIR=66778899AABB Speaker"}), form As Form1 = radio.Connect()
+            form.TabControl1.SelectedTab = form.TabBluetooth
             Assert.Empty(Dialogs.Answer(AddressOf form.btReadPairing.PerformClick))
             Assert.Equal({"001122334455 Headset", "66778899AABB Speaker"}, form.listPairing.Items.Cast(Of String))
 
@@ -31,7 +24,8 @@ Public Class BluetoothTests
 
     <Fact>
     Public Sub ReadReportsBluetoothOffAndNonePaired()
-        Using radio As New RadioLink({}), form As Form1 = Connect(radio)
+        Using radio As New RadioLink({}), form As Form1 = radio.Connect()
+            form.TabControl1.SelectedTab = form.TabBluetooth
             form.listPairing.Items.Add("001122334455 Headset")
             Assert.Equal({"ペアリングされた機器はありません"}, Dialogs.Answer(AddressOf form.btReadPairing.PerformClick))
             Assert.Equal(0, form.listPairing.Items.Count)

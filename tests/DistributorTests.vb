@@ -3,18 +3,10 @@
 ''' text before the form loads.
 ''' </summary>
 Public Class DistributorTests
-    Private Shared Function Connect(ByVal radio As RadioLink) As Form1
-        Dim form As New Form1
-        form.txtDistributor.Text = "*富山"
-        form.Show()
-        form.cmbCom.SelectedItem = radio.Port
-        Return form
-    End Function
-
     <Fact>
     Public Sub CsmSerAndFirmAreReadWrittenAfterYesAndSaved()
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".X2E")
-        Using radio As New RadioLink({"CSM=C100", "SER=S200", "VER=1.05"}), form As Form1 = Connect(radio)
+        Using radio As New RadioLink({"CSM=C100", "SER=S200", "VER=1.05"}), form As Form1 = radio.Connect("*富山")
             Assert.Empty(Dialogs.Answer(AddressOf form.btRead.PerformClick))
             Assert.Equal({"C100", "S200", "1.05"}, {form.txtCSM.Text, form.txtSER.Text, form.txtVer.Text})
 
@@ -66,7 +58,7 @@ Public Class DistributorTests
 
     <Fact>
     Public Sub FlashWritesTheProgramOutsideLeftOutAreas()
-        Using radio As New RadioLink({}), form As Form1 = Connect(radio)
+        Using radio As New RadioLink({}), form As Form1 = radio.Connect("*富山")
             Dim path As String = Load(form, program)
             Assert.Equal(path, form.txtMOT.Text)
             Assert.Empty(Dialogs.Answer(AddressOf form.btnFlash.PerformClick))
@@ -79,7 +71,7 @@ Public Class DistributorTests
 
     <Fact>
     Public Sub FlashRefusesOtherModelAndBadChecksum()
-        Using radio As New RadioLink({"WHO=DJ-OTHER"}), form As Form1 = Connect(radio)
+        Using radio As New RadioLink({"WHO=DJ-OTHER"}), form As Form1 = radio.Connect("*富山")
             Dim path As String = Load(form, program)
             Assert.Equal({"MODEL NG"}, Dialogs.Answer(AddressOf form.btnFlash.PerformClick))
             Assert.DoesNotContain(File.ReadAllLines(radio.StateFile), Function(l) l.StartsWith("PRG"))

@@ -34,6 +34,18 @@ Friend Class RadioLink
     End Sub
 
     ''' <summary>
+    ''' A form started as the program starts it, with distributor in txtDistributor before it
+    ''' loads, and this port chosen in the port box.
+    ''' </summary>
+    Public Function Connect(Optional ByVal distributor As String = "") As Form1
+        Dim form As New Form1
+        form.txtDistributor.Text = distributor
+        form.Show()
+        form.cmbCom.SelectedItem = Port
+        Return form
+    End Function
+
+    ''' <summary>
     ''' The state file's value for key, or Nothing.
     ''' </summary>
     Public Function State(ByVal key As String) As String

@@ -14,16 +14,9 @@ Public Class RadioTests
         "MEM0200=FFFFFFFFFF01FFFFFFFFFFFFFFFFFFFF",
         "MEM1310=A6050300000000000000000000000000"}
 
-    Private Shared Function Connect(ByVal radio As RadioLink) As Form1
-        Dim form As New Form1
-        form.Show()
-        form.cmbCom.SelectedItem = radio.Port
-        Return form
-    End Function
-
     <Fact>
     Public Sub ReadFillsControlsAndGrid()
-        Using radio As New RadioLink(radioMemory), form As Form1 = Connect(radio)
+        Using radio As New RadioLink(radioMemory), form As Form1 = radio.Connect()
             Assert.Empty(Dialogs.Answer(AddressOf form.btRead.PerformClick))
             Assert.Equal("1W", Combo(form, TX_POWER).Text)
             Assert.Equal("中", Combo(form, VOL_EXT).Text)
@@ -38,10 +31,10 @@ Public Class RadioTests
 
     <Fact>
     Public Sub ReadReportsLockedRadioAndSilentPort()
-        Using radio As New RadioLink({"LOCKED=1"}), form As Form1 = Connect(radio)
+        Using radio As New RadioLink({"LOCKED=1"}), form As Form1 = radio.Connect()
             Assert.Equal({"無線機のロックを解除してください"}, Dialogs.Answer(AddressOf form.btRead.PerformClick))
         End Using
-        Using silent As New RadioLink({}, False), form As Form1 = Connect(silent)
+        Using silent As New RadioLink({}, False), form As Form1 = silent.Connect()
             Assert.Equal({"ERROR"}, Dialogs.Answer(AddressOf form.btRead.PerformClick))
             Assert.True(form.btRead.Enabled)
         End Using
@@ -50,7 +43,7 @@ Public Class RadioTests
     <Fact>
     Public Sub WriteThenReadGivesEditedValues()
         Using radio As New RadioLink({})
-            Using form As Form1 = Connect(radio)
+            Using form As Form1 = radio.Connect()
                 Combo(form, TX_POWER).SelectedIndex = 2
                 Check(form, TX_POWER).Checked = False
                 form.dgv(0, 0).Value = "CH10"
@@ -61,7 +54,7 @@ Public Class RadioTests
             Assert.Equal("A60A0300B00000000000000000000000", radio.State("MEM1310"))
             Assert.Equal("1", radio.State("RESTARTS"))
 
-            Using form As Form1 = Connect(radio)
+            Using form As Form1 = radio.Connect()
                 Assert.Empty(Dialogs.Answer(AddressOf form.btRead.PerformClick))
                 Assert.Equal("2W", Combo(form, TX_POWER).Text)
                 Assert.False(Check(form, TX_POWER).Checked)
