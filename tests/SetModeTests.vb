@@ -7,6 +7,7 @@ Public Class SetModeTests
         Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".X2E")
         Using form As New Form1
             form.Show()
+            Assert.True(form.TabSettings.ClientRectangle.Contains(form.btChkAll.Bounds))
             Dim boxes As List(Of CheckBox) = form.TabSettings.Controls.OfType(Of CheckBox).ToList()
             form.btChkAll.PerformClick()
             Assert.All(boxes, Sub(b) Assert.False(b.Checked))
@@ -41,6 +42,7 @@ Public Class SetModeTests
         Using form As New Form1
             form.Show()
             form.TabControl1.SelectedTab = form.TabCH
+            Assert.True(form.TabCH.ClientRectangle.Contains(form.lblPresetOnOff.Bounds))
             Assert.Equal("チャンネルモードが選択されています", form.lblPresetOnOff.Text)
             Combo(form, PRESET_MODE).SelectedIndex = 1
             form.TabControl1.SelectedTab = form.TabSettings
