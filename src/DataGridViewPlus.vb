@@ -7,16 +7,18 @@
 Public Class DataGridViewPlus
     Inherits DataGridView
 
+    Private Shared ReadOnly onMono As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing
+
     Protected Overrides Sub OnCellValidating(ByVal e As DataGridViewCellValidatingEventArgs)
         MyBase.OnCellValidating(e)
-        If (Type.GetType("Mono.Runtime") IsNot Nothing AndAlso e.Cancel = False AndAlso IsCurrentCellInEditMode) Then
+        If (onMono AndAlso e.Cancel = False AndAlso IsCurrentCellInEditMode) Then
             OnCellParsing(New DataGridViewCellParsingEventArgs(e.RowIndex, e.ColumnIndex, e.FormattedValue, Columns(e.ColumnIndex).ValueType, CurrentCell.InheritedStyle))
         End If
     End Sub
 
     Protected Overrides Sub OnCellMouseEnter(ByVal e As DataGridViewCellEventArgs)
         MyBase.OnCellMouseEnter(e)
-        If (Type.GetType("Mono.Runtime") IsNot Nothing AndAlso e.ColumnIndex >= 0 AndAlso e.RowIndex >= 0) Then
+        If (onMono AndAlso e.ColumnIndex >= 0 AndAlso e.RowIndex >= 0) Then
             InvalidateCell(e.ColumnIndex, e.RowIndex)
         End If
     End Sub

@@ -2256,12 +2256,14 @@ EXIT_SEQ:
     End Sub
 
     Private Sub UsersManualToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles UsersManualToolStripMenuItem.Click
+        Dim url As String = "https://radio-maker.example/item/uploads/DJ-DPX2E_manual/"
+
         ' Mono 6.8 finds xdg-open for an address but never runs it, so under Mono it is named here.
         If (Type.GetType("Mono.Runtime") IsNot Nothing) Then
-            System.Diagnostics.Process.Start("xdg-open", "https://radio-maker.example/item/uploads/DJ-DPX2E_manual/")
+            System.Diagnostics.Process.Start("xdg-open", url)
             Exit Sub
         End If
-        System.Diagnostics.Process.Start("https://radio-maker.example/item/uploads/DJ-DPX2E_manual/")
+        System.Diagnostics.Process.Start(url)
     End Sub
 
     Private Sub btReadPairing_Click(sender As Object, e As EventArgs) Handles btReadPairing.Click

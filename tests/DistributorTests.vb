@@ -5,7 +5,7 @@
 Public Class DistributorTests
     <Fact>
     Public Sub CsmSerAndFirmAreReadWrittenAfterYesAndSaved()
-        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".X2E")
+        Dim path As String = TempPath(".X2E")
         Using radio As New RadioLink({"CSM=C100", "SER=S200", "VER=1.05"}), form As Form1 = radio.Connect("*富山")
             Assert.Empty(Dialogs.Answer(AddressOf form.btRead.PerformClick))
             Assert.Equal({"C100", "S200", "1.05"}, {form.txtCSM.Text, form.txtSER.Text, form.txtVer.Text})
@@ -50,7 +50,7 @@ Public Class DistributorTests
         Record("S7", &HFFFFFF00L, 4, {})}
 
     Private Shared Function Load(ByVal form As Form1, ByVal lines As String()) As String
-        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".mot")
+        Dim path As String = TempPath(".mot")
         File.WriteAllLines(path, lines)
         Dialogs.Answer(AddressOf form.btnOpenMOT.PerformClick, path)
         Return path

@@ -6,7 +6,7 @@ Public Class FileTests
 
     <Fact>
     Public Sub OpenFillsControlsGridAndTitle()
-        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".X2E")
+        Dim path As String = TempPath(".X2E")
         File.WriteAllLines(path, {
             "START:DPX2E",
             "SETTINGS:" & New String("F"c, 28) & "01" & New String("F"c, 482),
@@ -30,7 +30,7 @@ Public Class FileTests
 
     <Fact>
     Public Sub SaveWritesEveryLineAndOpensToSameScreen()
-        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".X2E")
+        Dim path As String = TempPath(".X2E")
         Using form As New Form1
             form.Show()
             Combo(form, TX_POWER).SelectedIndex = 2

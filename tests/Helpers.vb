@@ -138,3 +138,12 @@ Friend Module Desktop
         Next
     End Sub
 End Module
+
+''' <summary>
+''' A new file name with extension in the temporary folder.
+''' </summary>
+Friend Module TempFiles
+    Public Function TempPath(ByVal extension As String) As String
+        Return IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & extension)
+    End Function
+End Module

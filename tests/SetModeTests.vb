@@ -4,7 +4,7 @@
 Public Class SetModeTests
     <Fact>
     Public Sub CheckBoxesToggleTogetherAndUncheckedIsSavedAsA5()
-        Dim path As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".X2E")
+        Dim path As String = TempPath(".X2E")
         Using form As New Form1
             form.Show()
             Assert.True(form.TabSettings.ClientRectangle.Contains(form.btChkAll.Bounds))
