@@ -2207,12 +2207,12 @@ ERROR_EXIT:
         End If
 
         ' The first eight characters of the WHO reply are compared with the eight values cpu
-        ' returns from &HFFF00. On a mismatch the flash goes ahead only when all eight are &HFF,
-        ' and an empty reply skips the check.
+        ' returns from &HFFF00; a shorter reply is a mismatch. On a mismatch the flash goes ahead
+        ' only when all eight are &HFF, and an empty reply skips the check.
         strRx = sio.SioSendData("AL~WHO", 200)
         If (strRx <> "") Then
             For i = 0 To 7
-                If (cpu(&HFFF00 + i) <> Asc(Mid(strRx, i + 1, 1))) Then
+                If (i >= Len(strRx)) OrElse (cpu(&HFFF00 + i) <> Asc(Mid(strRx, i + 1, 1))) Then
                     Exit For
                 End If
             Next
@@ -2271,14 +2271,13 @@ EXIT_SEQ:
         Dim i1 As Integer
         Dim times As Integer
 
-        ' Up to ten tries are made, 200 ms apart, while the reply is empty. "NG" means Bluetooth
-        ' is off and "0" means no pairings. A one-character reply is the count, so at most nine
-        ' entries are listed, each fetched by index and cut to 99 characters. Other replies are
-        ' sent again without using up a try.
+        ' Up to ten tries are made, 200 ms apart, while the reply is empty or neither "NG" nor one
+        ' digit. "NG" means Bluetooth is off and "0" means no pairings. A one-digit reply is the
+        ' count, so at most nine entries are listed, each fetched by index and cut to 99 characters.
         times = 10
         Do While (times <> 0)
             strRx = sio.SioSendData("AL~BTPI?", 100)
-            If String.IsNullOrEmpty(strRx) Then
+            If String.IsNullOrEmpty(strRx) OrElse (strRx <> "NG" AndAlso Not (strRx Like "#")) Then
                 times -= 1
                 If (times <> 0) Then
                     System.Threading.Thread.Sleep(200)

@@ -23,7 +23,7 @@ Public Class BluetoothTests
     End Sub
 
     <Fact>
-    Public Sub ReadReportsBluetoothOffAndNonePaired()
+    Public Sub ReadReportsBluetoothOffNonePairedAndFailure()
         Using radio As New RadioLink({}), form As Form1 = radio.Connect()
             form.TabControl1.SelectedTab = form.TabBluetooth
             form.listPairing.Items.Add("001122334455 Headset")
@@ -35,6 +35,13 @@ Public Class BluetoothTests
             Assert.Empty(Dialogs.Answer(AddressOf form.btWrite.PerformClick))
             form.TabControl1.SelectedTab = form.TabBluetooth
             Assert.Equal({"Bluetoothの設定をONにしてからボタンを押してください"}, Dialogs.Answer(AddressOf form.btReadPairing.PerformClick))
+        End Using
+
+        ' A count of two characters is no answer the program reads: it gives up after its tries.
+        Using radio As New RadioLink(Enumerable.Range(0, 10).Select(Function(i) "PAIR=00112233445" & i & " Dev" & i)), form As Form1 = radio.Connect()
+            form.TabControl1.SelectedTab = form.TabBluetooth
+            Assert.Equal({"ペアリング情報を取得できませんでした"}, Dialogs.Answer(AddressOf form.btReadPairing.PerformClick))
+            Assert.Equal(0, form.listPairing.Items.Count)
         End Using
     End Sub
 End Class
