@@ -13,7 +13,7 @@ Partial Public Class Form1
     Const CH_351_SKY_MIN As Integer = 83
     Const CH_351_SKY_MAX As Integer = 97
     ''' <summary>
-    ''' This is the same 115200 that btRead_Click and btWrite_Click set directly.
+    ''' The normal baud rate, set for reading, writing and flashing.
     ''' </summary>
     Const BR_NML As Integer = 115200
 
@@ -633,12 +633,11 @@ Partial Public Class Form1
             cmbSettings(GetOrder(item_name.BT_VOL_ENABLE)).Items.Add(str1)
         Next
 
-        ' GetOrder takes item_name values, so 39, 40 and 41 are DIS_RESET, DIS_ENTSET1 and
-        ' DIS_ENTSET2. Index 1 of each maps to "01".
+        ' Index 1 of each maps to "01".
         For Each str1 As String In New String() {"許可する", "禁止する"}
-            cmbSettings(GetOrder(39)).Items.Add(str1)
-            cmbSettings(GetOrder(40)).Items.Add(str1)
-            cmbSettings(GetOrder(41)).Items.Add(str1)
+            cmbSettings(GetOrder(item_name.DIS_RESET)).Items.Add(str1)
+            cmbSettings(GetOrder(item_name.DIS_ENTSET1)).Items.Add(str1)
+            cmbSettings(GetOrder(item_name.DIS_ENTSET2)).Items.Add(str1)
         Next
 
         For Each str1 As String In New String() {"1秒", "5秒", "10秒", "20秒", "30秒"}
@@ -649,7 +648,7 @@ Partial Public Class Form1
             cmbSettings(GetOrder(item_name.PRESET_MODE)).Items.Add(str1)
         Next
         '-----------------------------------------------------------------
-        cmbSettings(GetOrder(0)).Items.AddRange(strPow)
+        cmbSettings(GetOrder(item_name.TX_POWER)).Items.AddRange(strPow)
 
         For Each str1 As String In New String() {"低い(-6dB)", "標準(+3dB)", "高い(+9dB)"}
             cmbSettings(GetOrder(item_name.MG_BODY)).Items.Add(str1)
@@ -731,37 +730,33 @@ Partial Public Class Form1
         Next
         '0-4
         For i As Integer = 0 To 4
-            ' item_name 5 is BEEP.
-            cmbSettings(GetOrder(5)).Items.Add(i)
+            cmbSettings(GetOrder(item_name.BEEP)).Items.Add(i)
         Next
 
         '0-5
-        cmbSettings(GetOrder(6)).Items.Add("オフ")
-        ' item_name 6 is CB, whose list starts at オフ.
+        cmbSettings(GetOrder(item_name.CB)).Items.Add("オフ")
         For i As Integer = 1 To 5
-            cmbSettings(GetOrder(6)).Items.Add(i)
+            cmbSettings(GetOrder(item_name.CB)).Items.Add(i)
             cmbSettings(GetOrder(item_name.CUSTOMER_KEEP_TM)).Items.Add(i & "秒")
         Next
 
         '1-4
         For i As Integer = 1 To 4
-            ' item_name 4 is VOL_VOICE.
-            cmbSettings(GetOrder(4)).Items.Add(i)
+            cmbSettings(GetOrder(item_name.VOL_VOICE)).Items.Add(i)
         Next
 
         For i As Integer = 1 To 50
             cmbSettings(GetOrder(item_name.PRESET_CH)).Items.Add(i)
         Next
 
-        ' item_name 33 is DUAL_SPD, with 0.5 to 2.0 s in 0.1 s steps (16 entries). The 2.01 end
-        ' keeps 2.0 despite rounding in the Double steps.
+        ' DUAL_SPD runs from 0.5 to 2.0 s in 0.1 s steps (16 entries). The 2.01 end keeps 2.0
+        ' despite rounding in the Double steps.
         For i As Double = 0.5 To 2.01 Step 0.1
-            cmbSettings(GetOrder(33)).Items.Add(Format(i, "0.0") & "秒")
+            cmbSettings(GetOrder(item_name.DUAL_SPD)).Items.Add(Format(i, "0.0") & "秒")
         Next
 
         For Each str1 As String In New String() {"オフ", "オン", "オン(解除不可)"}
-            ' item_name 38 is KEY_LOCK.
-            cmbSettings(GetOrder(38)).Items.Add(str1)
+            cmbSettings(GetOrder(item_name.KEY_LOCK)).Items.Add(str1)
         Next
 
         For i2 As Integer = 0 To arSettingsLabel.GetLength(0) - 1
@@ -802,7 +797,7 @@ Partial Public Class Form1
         ' Controls stay disabled for the whole exchange. Every exit path reaches EXIT_SEQ, which
         ' enables them again.
         SetControl(False)
-        sio.BAUD_RATE = 115200
+        sio.BAUD_RATE = BR_NML
         ' Up to ten attempts are made, and the radio must answer exactly "OK". After a For loop
         ' runs to its end the counter is one past the limit, so 10 here means no attempt
         ' succeeded.
@@ -1016,7 +1011,7 @@ EXIT_SEQ:
         Dim i As Integer
 
         SetControl(False)
-        sio.BAUD_RATE = 115200
+        sio.BAUD_RATE = BR_NML
         For loopCount = 0 To 9
             ' This is the same ten-attempt handshake as in btRead_Click.
             strRx = sio.SioSendData("AL~LCDX ", 100)
@@ -2142,13 +2137,12 @@ ERROR_EXIT:
     ''' <summary>
     ''' Returns the row of arSettingsLabel whose column 0 holds the given item_name value. When no
     ''' row matches, the loop runs to its end and the row count (56) is returned, which is past
-    ''' every control PutControls creates. Bare integers passed here elsewhere are item_name values,
-    ''' not row numbers.
+    ''' every control PutControls creates.
     ''' </summary>
     Function GetOrder(ByVal item_name_x As Integer) As Integer
         Dim i1 As Integer
         For i1 = 0 To arSettingsLabel.GetLength(0) - 1
-            If DirectCast(item_name_x, Integer) = arSettingsLabel(i1, 0) Then
+            If item_name_x = arSettingsLabel(i1, 0) Then
                 Exit For
             End If
         Next
