@@ -1006,7 +1006,6 @@ EXIT_SEQ:
     End Sub
 
     Private Sub btWrite_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btWrite.Click, WriteALLDataToolStripMenuItem.Click
-        Dim result As String
         Dim loopCount As Integer
         Dim i As Integer
 
@@ -1229,7 +1228,7 @@ EXIT_SEQ:
     ''' strSys22, and every other row from strSysAll.
     ''' </summary>
     Private Sub ExpandSettings()
-        Dim val1, val2, val3 As Integer
+        Dim val1 As Integer
 
         strMinAll = strMinAllX1
 
@@ -1434,17 +1433,14 @@ EXIT_SEQ:
         End If
     End Sub
 
-    Private Sub MakeSettingsSub22(ByVal item_name_x As Integer, ByVal eeprom_order As Integer)
-        Dim val1, val2, val3 As Integer
+    Private Sub MakeSettingsSub22(ByVal order As Integer, ByVal eeprom_order As Integer)
+        Dim val2 As Integer
         Dim res As String
-        Dim order As Integer
 
-        order = GetOrder(item_name_x)
-        ' item_name_x is already a row index from GetOrder here, so it indexes cmbSettings
-        ' directly. The index is written as four hex characters, low byte first: UC 300 = "012C"
-        ' is stored as "2C01". eeprom_order 2 lands on characters 9-12 and 3 on 13-16, the places
-        ' ExpandSettings reads back.
-        val2 = cmbSettings((item_name_x)).SelectedIndex
+        ' order is a row index from GetOrder. The index is written as four hex characters, low
+        ' byte first: UC 300 = "012C" is stored as "2C01". eeprom_order 2 lands on characters 9-12
+        ' and 3 on 13-16, the places ExpandSettings reads back.
+        val2 = cmbSettings(order).SelectedIndex
         res = Hex(val2)
         Do While (Len(res) < 4)
             res = "0" & res
