@@ -498,7 +498,7 @@ Partial Public Class Form1
 
         val1 = dgv.RowCount
 
-        ' The grid is hidden while rows are added, so GridCellEnter1, which checks Visible, sends
+        ' The grid is hidden while rows are added, so dgv_CellEnter, which checks Visible, sends
         ' no F4.
         dgv.Visible = False
 
@@ -1712,12 +1712,10 @@ ERROR_EXIT:
             Exit Sub
         End If
 
-        Dim strFullPath As String = strFileName
-
         Dim chNo As Integer
 
         Try
-            Dim lines() As String = System.IO.File.ReadAllLines(strFullPath, sEncode)
+            Dim lines() As String = System.IO.File.ReadAllLines(strFileName, sEncode)
 
             For i = 0 To lines.Length - 1
                 buff = Split(lines(i), ":", 2)
@@ -1762,7 +1760,7 @@ ERROR_EXIT:
                 End If
             Next
 
-            TITLE_FILE_NAME = " [" & strFullPath & "]"
+            TITLE_FILE_NAME = " [" & strFileName & "]"
             Me.Text = strTitleBarBase + " " + txtDistributor.Text + TITLE_FILE_NAME
         Catch ex As Exception
             MessageBox.Show(Err.Description, "ERROR")
@@ -1779,47 +1777,46 @@ ERROR_EXIT:
             Exit Sub
         End If
 
-        Dim strFullPath As String = strFileName
         Dim i As Integer
 
         ' Files are written and read as shift_jis, and both sides must agree for non-ASCII text in
         ' the free-text fields.
-        System.IO.File.WriteAllText(strFullPath, "START:DPX2E" + vbCrLf, sEncode)
-        System.IO.File.AppendAllText(strFullPath, "SETTINGS:" + MakeSettings() + vbCrLf, sEncode)
+        System.IO.File.WriteAllText(strFileName, "START:DPX2E" + vbCrLf, sEncode)
+        System.IO.File.AppendAllText(strFileName, "SETTINGS:" + MakeSettings() + vbCrLf, sEncode)
         ' strSys22 is saved after MakeSettings on the line above has patched UC and SCR_CODE into
         ' it. Swapping the two lines would save the values from before the edit.
-        System.IO.File.AppendAllText(strFullPath, "SETTINGS22:" + strSys22 + vbCrLf, sEncode)
-        System.IO.File.AppendAllText(strFullPath, "DIS_RESET:" + MakeSettingsDisReset() + vbCrLf, sEncode)
-        System.IO.File.AppendAllText(strFullPath, "DIS_ENTEZSET:" + MakeSettingsDisEntEzSet() + vbCrLf, sEncode)
-        System.IO.File.AppendAllText(strFullPath, "DIS_ENTSET:" + MakeSettingsDisEntSet() + vbCrLf, sEncode)
-        System.IO.File.AppendAllText(strFullPath, "HIDE_SETMODE:" + MakeHideSetmode() + vbCrLf, sEncode)
+        System.IO.File.AppendAllText(strFileName, "SETTINGS22:" + strSys22 + vbCrLf, sEncode)
+        System.IO.File.AppendAllText(strFileName, "DIS_RESET:" + MakeSettingsDisReset() + vbCrLf, sEncode)
+        System.IO.File.AppendAllText(strFileName, "DIS_ENTEZSET:" + MakeSettingsDisEntEzSet() + vbCrLf, sEncode)
+        System.IO.File.AppendAllText(strFileName, "DIS_ENTSET:" + MakeSettingsDisEntSet() + vbCrLf, sEncode)
+        System.IO.File.AppendAllText(strFileName, "HIDE_SETMODE:" + MakeHideSetmode() + vbCrLf, sEncode)
 
         ' Record 0 is saved too, rebuilt from the settings combo boxes.
         For i = 0 To 50
-            System.IO.File.AppendAllText(strFullPath, "CH" & Format(i, "00") & ":" & MakeCh(i) + vbCrLf, sEncode)
+            System.IO.File.AppendAllText(strFileName, "CH" & Format(i, "00") & ":" & MakeCh(i) + vbCrLf, sEncode)
         Next
 
         ' CSM, SER and VER are saved only when visible. The loader fills the boxes whether or not
         ' they are shown.
         If (txtCSM.Visible = True) Then
-            System.IO.File.AppendAllText(strFullPath, "CSM:" & txtCSM.Text + vbCrLf, sEncode)
+            System.IO.File.AppendAllText(strFileName, "CSM:" & txtCSM.Text + vbCrLf, sEncode)
         End If
         If (txtSER.Visible = True) Then
-            System.IO.File.AppendAllText(strFullPath, "SER:" & txtSER.Text + vbCrLf, sEncode)
+            System.IO.File.AppendAllText(strFileName, "SER:" & txtSER.Text + vbCrLf, sEncode)
         End If
         If (txtVer.Visible = True) Then
-            System.IO.File.AppendAllText(strFullPath, "VER:" & txtVer.Text + vbCrLf, sEncode)
+            System.IO.File.AppendAllText(strFileName, "VER:" & txtVer.Text + vbCrLf, sEncode)
         End If
 
         If (txtReceiptNo.Visible = True) Then
-            System.IO.File.AppendAllText(strFullPath, "RECEIPT_NO:" & txtReceiptNo.Text + vbCrLf, sEncode)
+            System.IO.File.AppendAllText(strFileName, "RECEIPT_NO:" & txtReceiptNo.Text + vbCrLf, sEncode)
         End If
         If (txtDistributor2.Visible = True) Then
-            System.IO.File.AppendAllText(strFullPath, "DISTRIBUTOR2:" & txtDistributor2.Text + vbCrLf, sEncode)
+            System.IO.File.AppendAllText(strFileName, "DISTRIBUTOR2:" & txtDistributor2.Text + vbCrLf, sEncode)
         End If
-        System.IO.File.AppendAllText(strFullPath, "END:" + vbCrLf, sEncode)
+        System.IO.File.AppendAllText(strFileName, "END:" + vbCrLf, sEncode)
 
-        TITLE_FILE_NAME = " [" & strFullPath & "]"
+        TITLE_FILE_NAME = " [" & strFileName & "]"
         Me.Text = strTitleBarBase + " " + txtDistributor.Text + TITLE_FILE_NAME
 
     End Sub
@@ -1859,7 +1856,7 @@ ERROR_EXIT:
     ''' <summary>
     ''' Entering a combo column sends F4 so its list drops down at once.
     ''' </summary>
-    Private Sub GridCellEnter1(sender As Object, e As DataGridViewCellEventArgs) Handles dgv.CellEnter
+    Private Sub dgv_CellEnter(sender As Object, e As DataGridViewCellEventArgs) Handles dgv.CellEnter
         If (dgv.Visible = True) Then
             If sender.Columns(e.ColumnIndex).Name = "chNumberInCell" OrElse
                sender.Columns(e.ColumnIndex).Name = "uc" OrElse
@@ -1901,7 +1898,7 @@ ERROR_EXIT:
     ''' The editing control is reused from cell to cell, so the handler is removed before being
     ''' added again to keep it attached only once.
     ''' </summary>
-    Private Sub DataGridView1_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles dgv.EditingControlShowing
+    Private Sub dgv_EditingControlShowing(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewEditingControlShowingEventArgs) Handles dgv.EditingControlShowing
         Dim cb As DataGridViewComboBoxEditingControl = TryCast(e.Control, DataGridViewComboBoxEditingControl)
 
         If cb Is Nothing Then Return
