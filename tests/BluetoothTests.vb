@@ -1,5 +1,5 @@
 ''' <summary>
-''' J12: the Bluetooth tab's buttons against the radio stand-in.
+''' The Bluetooth tab's buttons against the radio stand-in.
 ''' </summary>
 Public Class BluetoothTests
     <Fact>

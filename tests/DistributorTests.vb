@@ -1,5 +1,5 @@
 ''' <summary>
-''' J14 and J15: behind the distributor check, which the tests pass by setting txtDistributor's
+''' Distributor mode, behind the distributor check, which the tests pass by setting txtDistributor's
 ''' text before the form loads.
 ''' </summary>
 Public Class DistributorTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' J5 and J6: .X2E files opened and saved through the File menu.
+''' .X2E files opened and saved through the File menu.
 ''' </summary>
 Public Class FileTests
     Shared ReadOnly shiftJis As Text.Encoding = Text.Encoding.GetEncoding("shift_jis")

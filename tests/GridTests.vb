@@ -1,5 +1,5 @@
 ''' <summary>
-''' J7, J8 and J16: the preset grid as a person uses it.
+''' The preset grid as a person uses it.
 ''' </summary>
 Public Class GridTests
     ''' <summary>

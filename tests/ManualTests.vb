@@ -1,5 +1,5 @@
 ''' <summary>
-''' J13: the manual's page is handed to the desktop's browser, here a script named in $BROWSER
+''' The manual's page is handed to the desktop's browser, here a script named in $BROWSER
 ''' that records the address it is given.
 ''' </summary>
 Public Class ManualTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' J3 and J4: reading from and writing to the radio stand-in through the buttons.
+''' Reading from and writing to the radio stand-in through the buttons.
 ''' </summary>
 Public Class RadioTests
     ''' <summary>

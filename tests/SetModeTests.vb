@@ -1,5 +1,5 @@
 ''' <summary>
-''' J9, J10 and J11: the set-mode tab's check boxes, colour hints and the preset tab's mode label.
+''' The set-mode tab's check boxes, colour hints and the preset tab's mode label.
 ''' </summary>
 Public Class SetModeTests
     <Fact>

@@ -1,6 +1,6 @@
 Public Class StartTests
     ''' <summary>
-    ''' J1: the window's title, the 56 set-mode items with their defaults, the 50 preset rows from
+    ''' The window's title, the 56 set-mode items with their defaults, the 50 preset rows from
     ''' arPresetDef (all-F records as defaults) and the serial ports.
     ''' </summary>
     <Fact>
@@ -20,7 +20,7 @@ Public Class StartTests
     End Sub
 
     ''' <summary>
-    ''' J2: the port chosen is saved when the form loses focus and selected at the next start,
+    ''' The port chosen is saved when the form loses focus and selected at the next start,
     ''' while it is still there.
     ''' </summary>
     <Fact>
